@@ -1,0 +1,21 @@
+using System;
+using System.Windows.Forms;
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+
+namespace IronCADCOMInterop
+{
+	/// <summary>
+	/// Behaviour variable ids. The values must match the host type library.
+	/// </summary>
+	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeBehaviorComponentVariables")]
+	public enum EyeBehaviorComponentVariables
+	{
+		triMoveControl = 1,
+		triDropEvent = 2,
+		triDoubleClickEvent = 3,
+		triUpdateEvent = 4,
+		triPreUpdateEvent = 5,
+		triPostUpdateEvent = 6
+	}
+}
