@@ -38,7 +38,7 @@ Partial Class dlgCADViewer
         Me.tsBtrRunAssociatedApp = New System.Windows.Forms.ToolStripButton()
         Me.tsShowOrigin = New System.Windows.Forms.ToolStripButton()
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.IproCtrlCADViewer = New IPROCtrlCADViewer()
+        Me.IproCtrlCADViewer = New GARSAVIKCtrlCADViewer()
         Me.StatusStrip.SuspendLayout()
         Me.ToolMain.SuspendLayout()
         Me.Panel1.SuspendLayout()
@@ -182,7 +182,7 @@ Partial Class dlgCADViewer
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents IproCtrlCADViewer As IPROCtrlCADViewer
+    Friend WithEvents IproCtrlCADViewer As GARSAVIKCtrlCADViewer
     Friend WithEvents StatusStrip As StatusStrip
     Friend WithEvents tsLabel As ToolStripStatusLabel
     Friend WithEvents ToolMain As ToolStrip

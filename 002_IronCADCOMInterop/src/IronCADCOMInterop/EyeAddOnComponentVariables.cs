@@ -8,7 +8,7 @@ namespace IronCADCOMInterop
 	/// <summary>
 	/// COM type-equivalence enum. The values must match the host type library.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeAddOnComponentVariables")]
+	[Serializable]
 	public enum EyeAddOnComponentVariables
 	{
 		triClassID = 1

@@ -8,7 +8,7 @@ namespace IronCADCOMInterop
 	/// <summary>
 	/// Behaviour variable ids. The values must match the host type library.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeBehaviorComponentVariables")]
+	[Serializable]
 	public enum EyeBehaviorComponentVariables
 	{
 		triMoveControl = 1,

@@ -8,7 +8,7 @@ namespace IronCADCOMInterop
 	/// <summary>
 	/// Event action codes. The values are fixed by the host type library.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeEventActions")]
+	[Serializable]
 	public enum EyeEventActions
 	{
 		triDefault = 1,

@@ -7,7 +7,7 @@ namespace IronCADCOMInterop
 	/// <summary>
 	/// Position variable ids read by GetShapeRotation. Value 8 is not defined here.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyePositionAndAnchorComponentVariables")]
+	[Serializable]
 	public enum EyePositionAndAnchorComponentVariables
 	{
 		triX = 1,

@@ -7,7 +7,7 @@ namespace IronCADCOMInterop
 	/// <summary>
 	/// Bit flags: each value is a distinct power of two, so values can be combined.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeSelectedItemsTypes")]
+	[Serializable]
 	public enum EyeSelectedItemsTypes
 	{
 		triShape = 1,

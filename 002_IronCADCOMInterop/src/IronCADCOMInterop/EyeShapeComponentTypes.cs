@@ -10,7 +10,7 @@ namespace IronCADCOMInterop
 	/// triMaxComponentNumber shares the value 110 with triGuideCurve, so converting 110 back to a
 	/// name is ambiguous.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeShapeComponentTypes")]
+	[Serializable]
 	public enum EyeShapeComponentTypes
 	{
 		triAll = 0,

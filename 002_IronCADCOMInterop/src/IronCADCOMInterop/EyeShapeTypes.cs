@@ -7,7 +7,7 @@ namespace IronCADCOMInterop
 	/// <summary>
 	/// Shape kind ids. The values must match the host type library.
 	/// </summary>
-	[Serializable, TypeIdentifier("3DE03008-922D-11CF-AC2E-00A024581E5C", "IronCADCOMInterop.EyeShapeTypes")]
+	[Serializable]
 	public enum EyeShapeTypes
 	{
 		triGroupShape = 1,

@@ -5,7 +5,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("C845B20E-3212-4C84-8888-811BA45063EA")]
-    [TypeIdentifierAttribute()]
     public interface IZMathVector {
         [DispIdAttribute(1)]
         double X {
@@ -41,7 +40,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("40BC3948-C4AE-4869-95DB-84317E862681")]
-    [TypeIdentifierAttribute()]
     public interface IZMathPoint {
         [DispIdAttribute(1)]
         double Y {
@@ -77,7 +75,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("408F2326-F171-443B-A9EF-4AB250A2B1A8")]
-    [TypeIdentifierAttribute()]
     public interface IZDoc {
         [DispIdAttribute(5)]
         string Name {
@@ -90,7 +87,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("63AC94CB-6F77-4640-8442-6891C61D006B")]
-    [TypeIdentifierAttribute()]
     public interface IZSceneDocProperty {
         [DispIdAttribute(1)]
         eZLengthUnit LengthUnit {
@@ -102,11 +98,12 @@ namespace interop.ICApiIronCAD {
             [DispIdAttribute(1)]
             set;
         }
+        eZMassUnit MassUnit { get; }
+        eZAngleUnit AngleUnit { get; }
     }
     
     [ComImportAttribute()]
     [GuidAttribute("69EF5583-A26D-4913-A2F6-DBFF73E1B8A3")]
-    [TypeIdentifierAttribute()]
     public interface IZElement {
         [DispIdAttribute(1)]
         eZElementType Type {
@@ -148,7 +145,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("F20F2411-05C4-4CA6-B2B4-5DB29531EDD7")]
-    [TypeIdentifierAttribute()]
     public interface IZPart {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.Interface)]
@@ -178,11 +174,11 @@ namespace interop.ICApiIronCAD {
             [DispIdAttribute(14)]
             set;
         }
+        bool ThreadedHolesSuppressed { get; set; }
     }
     
     [ComImportAttribute()]
     [GuidAttribute("05667879-65CD-4417-AFB8-16E09A669D06")]
-    [TypeIdentifierAttribute()]
     public interface IZSheetMetalPart {
         [DispIdAttribute(4)]
         double Thickness {
@@ -193,6 +189,9 @@ namespace interop.ICApiIronCAD {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [DispIdAttribute(8)]
         void GetStockProperties([MarshalAs(UnmanagedType.BStr)] out string strName, [MarshalAs(UnmanagedType.BStr)] out string strCode, out double pfWeight, out int plGauge, out double pdThickness, out double pdKfactor, out double pdMinBendRadius);
+        /// <summary>7 values a bend line: start and end point, then the bend angle in degrees.</summary>
+        [return: MarshalAs(UnmanagedType.Struct)]
+        object GetBendLines();
     }
     
     /// <summary>
@@ -200,7 +199,6 @@ namespace interop.ICApiIronCAD {
     /// </summary>
     [ComImportAttribute()]
     [GuidAttribute("FF3496FC-7AD7-4F55-8CF2-2AC0DD6B83B9")]
-    [TypeIdentifierAttribute()]
     public interface IZExtrudeFeature {
         [DispIdAttribute(3)]
         IZProfile CrossSection {
@@ -213,7 +211,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("76882D59-FBB5-466F-9E3E-AE811DBD07EA")]
-    [TypeIdentifierAttribute()]
     public interface IZSpinFeature {
         [DispIdAttribute(4)]
         IZProfile CrossSection {
@@ -226,7 +223,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("33766D23-93A4-42FD-883D-4459706C177C")]
-    [TypeIdentifierAttribute()]
     public interface IZEdgeCurve {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [DispIdAttribute(1)]
@@ -241,7 +237,6 @@ namespace interop.ICApiIronCAD {
     /// </summary>
     [ComImportAttribute()]
     [GuidAttribute("3B871882-DD19-48EE-93EA-5945381B3D5F")]
-    [TypeIdentifierAttribute()]
     public interface IZProfile {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [DispIdAttribute(3)]
@@ -266,7 +261,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("679C73AB-CF2B-48A0-B9D7-F50D8B0229D9")]
-    [TypeIdentifierAttribute()]
     public interface IZSceneDocUtility {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.Interface)]
@@ -276,7 +270,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("97DF72DC-6916-4C58-AF9D-0B927534818C")]
-    [TypeIdentifierAttribute()]
     public interface IZPartProperty {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [DispIdAttribute(5)]
@@ -285,7 +278,6 @@ namespace interop.ICApiIronCAD {
     
     [ComImportAttribute()]
     [GuidAttribute("75DCDA23-5D9E-4D01-8049-2CFC7A1D40F9")]
-    [TypeIdentifierAttribute()]
     public interface IZSceneElement {
         [MethodImplAttribute(MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.Interface)]
@@ -294,7 +286,6 @@ namespace interop.ICApiIronCAD {
     }
     
     /// <summary>Curve Types in 3D space</summary>
-    [TypeIdentifierAttribute("0C40AF17-BFB7-4746-B9E6-AE387A3FDDEF", "interop.ICApiIronCAD.eZCurve3DType")]
     public enum eZCurve3DType {
         
         Z_CURVE3D_NOT_SUPPORTED = 0,
@@ -317,7 +308,6 @@ namespace interop.ICApiIronCAD {
     }
     
     /// <summary>Supported curve types in 2D space</summary>
-    [TypeIdentifierAttribute("0C40AF17-BFB7-4746-B9E6-AE387A3FDDEF", "interop.ICApiIronCAD.eZCurve2DType")]
     public enum eZCurve2DType {
         
         Z_CURVE2D_NOT_SUPPORTED = 0,
@@ -349,7 +339,6 @@ namespace interop.ICApiIronCAD {
     /// Defines the various element types; basically one for each node type that can
     /// exist an entity tree.
     /// </summary>
-    [TypeIdentifierAttribute("0C40AF17-BFB7-4746-B9E6-AE387A3FDDEF", "interop.ICApiIronCAD.eZElementType")]
     public enum eZElementType {
         
         Z_ELEMENT_UNKNOWN = 0,
@@ -450,8 +439,6 @@ namespace interop.ICApiIronCAD {
         
         Z_ELEMENT_REFERENCE_2D_IMPORT = 48,
     }
-    
-    [TypeIdentifierAttribute("0C40AF17-BFB7-4746-B9E6-AE387A3FDDEF", "interop.ICApiIronCAD.eZLengthUnit")]
     public enum eZLengthUnit {
         
         Z_MILLERMETER = 0,
@@ -465,10 +452,11 @@ namespace interop.ICApiIronCAD {
         Z_FOOT = 4,
         
         Z_YARD = 5,
+        zLengthUnit_Millimeters = 0, zLengthUnit_Centimeters = 1, zLengthUnit_Meters = 2,
+        zLengthUnit_Inches = 3, zLengthUnit_Feet = 4, zLengthUnit_Yards = 5,
     }
     
     /// <summary>Analytic types of surfaces supported</summary>
-    [TypeIdentifierAttribute("0C40AF17-BFB7-4746-B9E6-AE387A3FDDEF", "interop.ICApiIronCAD.eZSurfaceType")]
     public enum eZSurfaceType {
         
         Z_SURFACE_NOT_SUPPORTED = 0,

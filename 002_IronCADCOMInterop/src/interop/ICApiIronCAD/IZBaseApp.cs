@@ -8,7 +8,7 @@ namespace interop.ICApiIronCAD
 	/// Embedded COM interface: only the members used here are declared, and the DispIds must match
 	/// the host.
 	/// </summary>
-	[ComImport, Guid("A5B9AF7D-228B-4ED1-BA42-D51318F7EA20"), TypeIdentifier]
+	[ComImport, Guid("A5B9AF7D-228B-4ED1-BA42-D51318F7EA20")]
 	public interface IZBaseApp
 	{
 		[DispId(5)]
@@ -21,5 +21,6 @@ namespace interop.ICApiIronCAD
 			[param: MarshalAs(UnmanagedType.Interface), In]
 			set;
 		}
+		IZFrame Frame { get; }
 	}
 }

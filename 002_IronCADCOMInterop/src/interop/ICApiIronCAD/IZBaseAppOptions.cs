@@ -7,7 +7,7 @@ namespace interop.ICApiIronCAD
 	/// <summary>
 	/// Partial COM interface. Directories is read-only here.
 	/// </summary>
-	[ComImport, Guid("635694A5-0A8D-4711-9D89-3D944122DD54"), TypeIdentifier]
+	[ComImport, Guid("635694A5-0A8D-4711-9D89-3D944122DD54")]
 	public interface IZBaseAppOptions
 	{
 		[DispId(3)]

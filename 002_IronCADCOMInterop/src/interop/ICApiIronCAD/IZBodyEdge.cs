@@ -8,7 +8,7 @@ namespace interop.ICApiIronCAD
 	/// Partial COM interface for edge queries by edge id. The out points and vectors come from the
 	/// host.
 	/// </summary>
-	[ComImport, Guid("A84E04C5-CEF1-4C35-B8BA-FDB80835E6C6"), TypeIdentifier]
+	[ComImport, Guid("A84E04C5-CEF1-4C35-B8BA-FDB80835E6C6")]
 	public interface IZBodyEdge
 	{
 		[MethodImpl(MethodImplOptions.InternalCall), DispId(6)]

@@ -7,7 +7,7 @@ namespace interop.ICApiIronCAD
 	/// <summary>
 	/// Partial COM interface for face queries by face id.
 	/// </summary>
-	[ComImport, Guid("690AB7C3-C247-4391-BCF9-C04E3B2DCF4B"), TypeIdentifier]
+	[ComImport, Guid("690AB7C3-C247-4391-BCF9-C04E3B2DCF4B")]
 	public interface IZBodyFace
 	{
 		[MethodImpl(MethodImplOptions.InternalCall), DispId(10)]

@@ -7,7 +7,7 @@ namespace interop.ICApiIronCAD
 	/// <summary>
 	/// Partial COM interface. Working is passed as a BSTR in both directions.
 	/// </summary>
-	[ComImport, Guid("337BD882-154F-411C-B699-277F882CECDA"), TypeIdentifier]
+	[ComImport, Guid("337BD882-154F-411C-B699-277F882CECDA")]
 	public interface IZDirectoriesOptions
 	{
 		[DispId(1)]
