@@ -445,9 +445,9 @@ Public Class GARSAVIKCtrlCADViewer
                 ' which turns model Y upward into screen Y downward. With an 800x600 client the
                 ' target is (5,595) to (795,5).
                 to2DTransformDecal = Transformation4D.Translation(m_cVecTranslation) * _
-                    Transformation4D.Translation(height, width, 0) * _
+                    Transformation4D.Translation(width, height, 0) * _
                     Transformation4D.Scaling(m_dZoomFactor) * _
-                    Transformation4D.Translation(-height, -width, 0) * _
+                    Transformation4D.Translation(-width, -height, 0) * _
                     WW.Cad.Base.DxfUtil.GetScaleTransform(m_cModelBounds.Corner1, m_cModelBounds.Corner2, m_cModelBounds.Center, _
                       New Point3D(iMargin, ClientSize.Height - iMargin, 0), _
                       New Point3D(ClientSize.Width - iMargin, iMargin, 0), _
