@@ -89,7 +89,12 @@ Public Class GARSAVIKCtrlCADViewer
                 Else
                     m_cModel.Entities.Remove(m_cDXFPointOrigin)
                 End If
-                m_cGDIGraphics3D.CreateDrawables(m_cModel)
+                ' The drawables are rebuilt for the layout on display, as UpdateDrawing does.
+                If m_iLayoutToDisplay = 0 Then
+                    m_cGDIGraphics3D.CreateDrawables(m_cModel)
+                Else
+                    m_cGDIGraphics3D.CreateDrawables(m_cModel, m_cModel.ActiveLayout, Nothing)
+                End If
                 ' Bounds are recomputed from the rebuilt drawables, so the fit includes the point
                 ' at (0,0) only while it is shown.
                 m_cModelBounds = New Bounds3D()
@@ -328,6 +333,8 @@ Public Class GARSAVIKCtrlCADViewer
                 e.Graphics.DrawLine(cGreen, pointOrigin.X, pointOrigin.Y - m_iLenAx, pointOrigin.X + 3, pointOrigin.Y - m_iLenAx + m_iLenArrow)
                 e.Graphics.DrawLine(cGreen, pointOrigin.X, pointOrigin.Y - m_iLenAx, pointOrigin.X - 3, pointOrigin.Y - m_iLenAx + m_iLenArrow)
                 e.Graphics.DrawString("Y", cFont, cGreenBrush, pointOrigin.X - 9, pointOrigin.Y - m_iLenAx - 20)
+                cBlue.Dispose() : cRed.Dispose() : cGreen.Dispose() : cFont.Dispose()
+                cBlueBrush.Dispose() : cRedBrush.Dispose() : cGreenBrush.Dispose()
             End If
 
             If m_cWinZoom.IsActive Then
@@ -510,9 +517,8 @@ Public Class GARSAVIKCtrlCADViewer
 
             bRet = True
         Catch e As Exception
-            ' A load error shows the message and then ends the whole process.
+            ' A load error shows the message; the caller keeps the drawing it had.
             MessageBox.Show("Error: " & e.Message, "IxlaNix", MessageBoxButtons.OK, MessageBoxIcon.Hand)
-            Environment.Exit(1)
             bRet = False
         End Try
         Return bRet

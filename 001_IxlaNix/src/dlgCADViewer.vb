@@ -150,16 +150,22 @@ Public Class dlgCADViewer
     Private Function GetAppFolder() As String
 
         Dim key As RegistryKey
+        Dim keyParent As RegistryKey
         Dim strDir As String
 
         key = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         strDir = Nothing
         If Not (key Is Nothing) Then
+            keyParent = key
             key = key.OpenSubKey("Prirevo")
+            keyParent.Close()
             If Not (key Is Nothing) Then
+                keyParent = key
                 key = key.OpenSubKey("IronPROXT")
+                keyParent.Close()
                 If Not (key Is Nothing) Then
                     strDir = key.GetValue("ApplDir")
+                    key.Close()
                 End If
             End If
         End If
@@ -185,6 +191,7 @@ Public Class dlgCADViewer
                     ' If the key is missing, key is Nothing and the call throws. The catch leaves
                     ' the folder empty, so the associated program is used instead.
                     strIronCADFolder = key.GetValue("ThreadFile")
+                    key.Close()
                 Catch ex As Exception
                 End Try
 

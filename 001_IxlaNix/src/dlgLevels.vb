@@ -106,11 +106,13 @@ Public Class dlgLevels
                 ColorPickerLevel.Width = rect.Width
                 ColorPickerLevel.Left = GridLevels.Left + rect.Right - ColorPickerLevel.Width - 1
                 ColorPickerLevel.Top = GridLevels.Top + rect.Top
-                ' Tag is set before Color because setting Color can raise ColorChanged, which uses
-                ' Tag to find the layer to recolour.
+                ' Tag tells ColorChanged which layer to recolour. Showing the cell's colour in the
+                ' picker raises ColorChanged too, which bOnInit makes it ignore.
                 ColorPickerLevel.Tag = e.RowIndex
 
+                bOnInit = True
                 ColorPickerLevel.Color = GridLevels.Rows(e.RowIndex).Cells(2).Style.BackColor
+                bOnInit = False
                 ColorPickerLevel.Visible = True
             End If
         End If
@@ -135,6 +137,7 @@ Public Class dlgLevels
     End Sub
 
     Private Sub ColorPickerLevel_ColorChanged(sender As Object, e As EventArgs) Handles ColorPickerLevel.ColorChanged
+        If bOnInit Then Exit Sub
         Dim iIndex As Integer = CInt(ColorPickerLevel.Tag)
         Dim cLayer As DxfLayer = m_cCADViewerCtrl.DxfModel.Layers.Item(iIndex)
         cLayer.Color = WW.Cad.Model.Color.CreateFromRgb(ColorPickerLevel.Color.ToArgb)
@@ -176,9 +179,8 @@ Public Class dlgLevels
             Dim cLayer As DxfLayer = m_cCADViewerCtrl.DxfModel.Layers.Item(i)
             GridLevels.Rows(i).Cells(0).Value = cLayer.Name
             GridLevels.Rows(i).Cells(1).Value = cLayer.Enabled
-            ' Only the colour index is used, so the grid shows the indexed colour and not any RGB
-            ' value.
-            Dim c As WW.Cad.Model.Color = WW.Cad.Model.Color.CreateFromColorIndex(cLayer.Color.ColorIndex)
+            ' The layer's own colour, indexed or RGB, as on load.
+            Dim c As WW.Cad.Model.Color = cLayer.Color
             Try
                 GridLevels.Rows(i).Cells(2).Style.BackColor = System.Drawing.Color.FromArgb(c.ToArgb)
             Catch ex As Exception

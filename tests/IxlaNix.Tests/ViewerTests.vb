@@ -37,14 +37,29 @@ Public Class ViewerTests
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer
-                   WhenShown(Function(f) f IsNot v,
-                             Sub(f)
-                                 Find(Of ComboBox)(f, Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = Detail
-                                 Find(Of Button)(f, Function(x) x.Text = "Open").PerformClick()
-                             End Sub)
-                   v.tsBtnFileOpen.PerformClick()
+                   Dim open = Sub(file As String)
+                                  WhenShown(Function(f) f IsNot v AndAlso Not IsMessageBox(f),
+                                            Sub(f)
+                                                Find(Of ComboBox)(f, Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                Find(Of Button)(f, Function(x) x.Text = "Open").PerformClick()
+                                            End Sub)
+                                  v.tsBtnFileOpen.PerformClick()
+                              End Sub
+                   open(Detail)
                    Assert.Equal(Detail, c.CADFile)
                    Assert.Equal({"Model"}, v.tsComboLayout.Items.Cast(Of String)())
+                   AssertFitted(c, 50, 40)
+
+                   ' A drawing that fails to load is reported and the viewer keeps the one it shows.
+                   Dim dwg = Path.ChangeExtension(Detail, ".dwg"), text As String = Nothing
+                   File.WriteAllText(dwg, "")
+                   WhenShown(AddressOf IsMessageBox, Sub(f)
+                                                         text = MessageText(f)
+                                                         f.Close()
+                                                     End Sub)
+                   open(dwg)
+                   Assert.Contains("DWG", text)
+                   Assert.Equal(Detail, c.CADFile)
                    AssertFitted(c, 50, 40)
                End Sub)
     End Sub
@@ -102,6 +117,8 @@ Public Class ViewerTests
                    Assert.Equal({"Model", "Paper Space"}, v.tsComboLayout.Items.Cast(Of String)())
                    v.tsComboLayout.SelectedIndex = 1
                    AssertFitted(c, 400, 300)
+                   v.tsShowOrigin.PerformClick() ' the origin toggle keeps Paper Space shown
+                   AssertFitted(c, 400, 300)
                    v.tsComboLayout.SelectedIndex = 0
                    AssertFitted(c, 200, 100)
                End Sub)
@@ -128,6 +145,8 @@ Public Class ViewerTests
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer, bg = c.BackColor
                    Dim d As New dlgLevels With {.IxlaNix = c}
                    d.Show() : Pump()
+                   ClickCell(d.GridLevels, 2, 0) ' a click alone recolours nothing: layer 0 stays ACI 7, dark on the light background
+                   Assert.True(Count(Snap(c), Color.Black, bg) > 0)
                    Assert.True(Count(Snap(c), Color.Red, bg) > 0)
                    ClickCell(d.GridLevels, 1, 1) ' RED's visible box off: the insert on RED is no longer painted
                    Assert.Equal(0, Count(Snap(c), Color.Red, bg))

@@ -31,6 +31,7 @@ namespace BelmeTia
                 RegistryKey registryKey = global::BelmeTia.My.MyProject.Computer.Registry.CurrentUser.OpenSubKey("Software\\\\Prirevo\\\\IronPROXT\\\\");
                 if (registryKey != null)
                     language = Conversions.ToString(registryKey.GetValue("Language"));
+                registryKey?.Close();
                 // A missing key or empty value keeps the current culture.
                 if (Operators.CompareString(language, "", false) != 0)
                 {
@@ -53,12 +54,17 @@ namespace BelmeTia
             RegistryKey registryKey = global::BelmeTia.My.MyProject.Computer.Registry.CurrentUser.OpenSubKey("Software");
             if (registryKey != null)
             {
+                RegistryKey parentKey = registryKey;
                 registryKey = registryKey.OpenSubKey("Prirevo");
+                parentKey.Close();
                 if (registryKey != null)
                 {
+                    parentKey = registryKey;
                     registryKey = registryKey.OpenSubKey("IronPROXT");
+                    parentKey.Close();
                     if (registryKey != null)
                         appFolder = Conversions.ToString(registryKey.GetValue("ApplDir"));
+                    registryKey?.Close();
                 }
             }
             // VB string comparison treats null as equal to "", so a missing value also takes the
@@ -81,6 +87,7 @@ namespace BelmeTia
                 if (registryKey != null)
                 {
                     text = Conversions.ToString(registryKey.GetValue("TemplateDir"));
+                    registryKey.Close();
                     if (text.Contains("%APPDATA%"))
                     {
                         string appData = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
