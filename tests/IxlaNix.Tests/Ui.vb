@@ -160,6 +160,17 @@ Friend Module Ui
         Return f.GetType().Name = "MessageBoxForm"
     End Function
 
+    ''' <summary>Runs act and returns the text of the message box it shows, closing the box.</summary>
+    Function MessageOf(act As Action) As String
+        Dim text As String = Nothing
+        WhenShown(AddressOf IsMessageBox, Sub(f)
+                                              text = MessageText(f)
+                                              f.Close()
+                                          End Sub)
+        act()
+        Return text
+    End Function
+
     ''' <summary>A left click in the middle of a grid cell, as the mouse gives it.</summary>
     Sub ClickCell(g As DataGridView, col As Integer, row As Integer)
         Dim r = g.GetCellDisplayRectangle(col, row, False), x = r.X + r.Width \ 2, y = r.Y + r.Height \ 2

@@ -51,14 +51,9 @@ Public Class ViewerTests
                    AssertFitted(c, 50, 40)
 
                    ' A drawing that fails to load is reported and the viewer keeps the one it shows.
-                   Dim dwg = Path.ChangeExtension(Detail, ".dwg"), text As String = Nothing
+                   Dim dwg = Path.ChangeExtension(Detail, ".dwg")
                    File.WriteAllText(dwg, "")
-                   WhenShown(AddressOf IsMessageBox, Sub(f)
-                                                         text = MessageText(f)
-                                                         f.Close()
-                                                     End Sub)
-                   open(dwg)
-                   Assert.Contains("DWG", text)
+                   Assert.Contains("DWG", MessageOf(Sub() open(dwg)))
                    Assert.Equal(Detail, c.CADFile)
                    AssertFitted(c, 50, 40)
                End Sub)
@@ -204,13 +199,8 @@ Public Class ViewerTests
 
     <Fact> Sub V8_InfoTellsTheProductIsNotLicensed()
         Ui.Run(Sub()
-                   Dim v = Viewer(Plan), text As String = Nothing
-                   WhenShown(AddressOf IsMessageBox, Sub(f)
-                                                         text = MessageText(f)
-                                                         f.Close()
-                                                     End Sub)
-                   v.tsBtnInfo.PerformClick()
-                   Assert.Contains("not licensed", text)
+                   Dim v = Viewer(Plan)
+                   Assert.Contains("not licensed", MessageOf(AddressOf v.tsBtnInfo.PerformClick))
                End Sub)
     End Sub
 
@@ -226,13 +216,8 @@ Public Class ViewerTests
         Try
             Registry.CurrentUser.DeleteSubKeyTree(key, False)
             Ui.Run(Sub()
-                       Dim v = Viewer(Plan), text As String = Nothing
-                       WhenShown(AddressOf IsMessageBox, Sub(f)
-                                                             text = MessageText(f)
-                                                             f.Close()
-                                                         End Sub)
-                       v.tsBtrRunAssociatedApp.PerformClick()
-                       Assert.Contains("Error Running Application", text)
+                       Dim v = Viewer(Plan)
+                       Assert.Contains("Error Running Application", MessageOf(AddressOf v.tsBtrRunAssociatedApp.PerformClick))
 
                        Using k = Registry.CurrentUser.CreateSubKey("Software\IronCAD\InnovationSuite\Directories")
                            k.SetValue("ThreadFile", dir)
