@@ -60,15 +60,14 @@ Public Class dlgCADViewer
 
         Dim strColor As String = GetSetting("IxlaNix", "Settings", "BackgroundColor", "")
         If (strColor <> "") Then
-            ' The setting must hold at least four fields separated by ";", or indexing throws.
-            ' Color.FromArgb takes alpha first, so the first field becomes alpha and the next
-            ' three become red, green and blue. Each value must be 0–255.
+            ' The setting must hold at least four fields, "A;R;G;B", or indexing throws. Each value
+            ' must be 0–255.
             Dim strV() As String = Split(strColor, ";")
-            Dim R As Integer = Val(strV(0))
-            Dim G As Integer = Val(strV(1))
-            Dim B As Integer = Val(strV(2))
-            Dim A As Integer = Val(strV(3))
-            Dim clrBack As Color = Color.FromArgb(R, G, B, A)
+            Dim A As Integer = Val(strV(0))
+            Dim R As Integer = Val(strV(1))
+            Dim G As Integer = Val(strV(2))
+            Dim B As Integer = Val(strV(3))
+            Dim clrBack As Color = Color.FromArgb(A, R, G, B)
             Me.IproCtrlCADViewer.BackColor = clrBack
         End If
 
@@ -229,11 +228,11 @@ Public Class dlgCADViewer
         Dim strColor As String = GetSetting("IxlaNix", "Settings", "BackgroundColor", "")
         If (strColor <> "") Then
             Dim strV() As String = Split(strColor, ";")
-            Dim R As Integer = Val(strV(0))
-            Dim G As Integer = Val(strV(1))
-            Dim B As Integer = Val(strV(2))
-            Dim A As Integer = Val(strV(3))
-            Me.IproCtrlCADViewer.BackColor = Color.FromArgb(R, G, B, A)
+            Dim A As Integer = Val(strV(0))
+            Dim R As Integer = Val(strV(1))
+            Dim G As Integer = Val(strV(2))
+            Dim B As Integer = Val(strV(3))
+            Me.IproCtrlCADViewer.BackColor = Color.FromArgb(A, R, G, B)
         End If
 
         VerifyIfConvertAllElementsToColor()
@@ -251,11 +250,11 @@ Public Class dlgCADViewer
         If (bConvertElementsColor) Then
             If (strConvertElementsToColor <> "") Then
                 Dim strV() As String = Split(strConvertElementsToColor, ";")
-                Dim R As Integer = Val(strV(0))
-                Dim G As Integer = Val(strV(1))
-                Dim B As Integer = Val(strV(2))
-                Dim A As Integer = Val(strV(3))
-                Dim clrElements As Color = Color.FromArgb(R, G, B, A)
+                Dim A As Integer = Val(strV(0))
+                Dim R As Integer = Val(strV(1))
+                Dim G As Integer = Val(strV(2))
+                Dim B As Integer = Val(strV(3))
+                Dim clrElements As Color = Color.FromArgb(A, R, G, B)
                 Me.IproCtrlCADViewer.ConvertAllElementsToColor(clrElements)
                 Me.IproCtrlCADViewer.UpdateDrawing()
             End If
