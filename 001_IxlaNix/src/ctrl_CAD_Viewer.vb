@@ -112,8 +112,6 @@ Public Class GARSAVIKCtrlCADViewer
     Public Sub FitToScreen()
         m_cVecTranslation = Vector3D.Zero
         m_dZoomFactor = 1.0
-        Dim cPoint3DMin As New Point3D(9999999999, 9999999999, 0)
-        Dim cPoint3dMax As New Point3D(-9999999999, -9999999999, 0)
         If m_cModel.Entities.Count > 0 Then m_cGDIGraphics3D.BoundingBox(m_cModelBounds, m_cModelTransform)
         If Not m_cModel Is Nothing Then
             Dim oTransform As Matrix4D = CalculateTo2DTransform()
@@ -197,7 +195,6 @@ Public Class GARSAVIKCtrlCADViewer
                 Dim cDimension As DxfDimension = CType(ent, DxfDimension)
                 Dim cDxfBlock As WW.Cad.Model.Tables.DxfBlock = cDimension.Block
                 ApplyColorToBlock(cDxfBlock, cColor)
-                Dim cDxfDimension As DxfDimension = CType(ent, DxfDimension)
             ElseIf ent.EntityType = "LEADER" Then
                 Dim cLeader As DxfLeader = CType(ent, DxfLeader)
 
@@ -390,7 +387,7 @@ Public Class GARSAVIKCtrlCADViewer
                 ' move event adds only the motion since the previous one.
                 Dim iX As Integer = e.X - m_cPointMouseClickLocation.X
                 Dim iY As Integer = e.Y - m_cPointMouseClickLocation.Y
-                m_cVecTranslation += New Vector3D(CDbl(iX), CDbl(iY), 0)
+                m_cVecTranslation += New Vector3D(iX, iY, 0)
                 CalculateTo2DTransform()
                 Invalidate()
                 m_cPointMouseClickLocation = e.Location
@@ -436,8 +433,7 @@ Public Class GARSAVIKCtrlCADViewer
     ''' </summary>
     Private Function CalculateTo2DTransform() As Matrix4D
         Dim to2DTransform As Matrix4D
-        Dim bUseFitToScreen As Boolean = False
-        Dim iMargin As Double = 5
+        Dim dMargin As Double = 5
         Dim to2DTransformDecal As Matrix4D = Matrix4D.Identity
 
 
@@ -456,8 +452,8 @@ Public Class GARSAVIKCtrlCADViewer
                     Transformation4D.Scaling(m_dZoomFactor) * _
                     Transformation4D.Translation(-width, -height, 0) * _
                     WW.Cad.Base.DxfUtil.GetScaleTransform(m_cModelBounds.Corner1, m_cModelBounds.Corner2, m_cModelBounds.Center, _
-                      New Point3D(iMargin, ClientSize.Height - iMargin, 0), _
-                      New Point3D(ClientSize.Width - iMargin, iMargin, 0), _
+                      New Point3D(dMargin, ClientSize.Height - dMargin, 0), _
+                      New Point3D(ClientSize.Width - dMargin, dMargin, 0), _
                         New WW.Math.Point3D(ClientSize.Width / 2, ClientSize.Height / 2, 0))
 
                 m_cGDIGraphics3D.To2DTransform = to2DTransformDecal * m_cModelTransform
@@ -504,8 +500,7 @@ Public Class GARSAVIKCtrlCADViewer
             CalculateTo2DTransform()
 
             'GARSAVIK : Add Point to show the origin 
-            Dim cPointOrigin = New Point3D(0, 0, 0)
-            m_cDXFPointOrigin = New DxfPoint(cPointOrigin)
+            m_cDXFPointOrigin = New DxfPoint(New Point3D(0, 0, 0))
 
             If (m_bShowOrigin = True) Then
                 m_cModel.Entities.Add(m_cDXFPointOrigin)
@@ -531,14 +526,14 @@ End Class
 ''' release. The rectangle is therefore drawn on the drawing under the current view transform.
 ''' </summary>
 Public Class WinZoom
-    Private m_cSketcher As GARSAVIKCtrlCADViewer
+    Private m_cViewer As GARSAVIKCtrlCADViewer
     Private m_cP0 As Point2D
     Private m_cP1 As Point2D
     Private m_bIsActive As Boolean
     Private m_bOnDrawing As Boolean
 
-    Public Sub New(cSketcher As GARSAVIKCtrlCADViewer)
-        m_cSketcher = cSketcher
+    Public Sub New(cViewer As GARSAVIKCtrlCADViewer)
+        m_cViewer = cViewer
     End Sub
 
     Public Property IsActive() As Boolean
@@ -603,8 +598,8 @@ Public Class WinZoom
     Private Sub Draw(g As Graphics)
         Dim pen As New Pen(brush:=System.Drawing.Brushes.MidnightBlue, width:=-1.0F)
         pen.DashStyle = DashStyle.Dot
-        Dim start As Point = m_cSketcher.ConvertModelPoint2Video(m_cP0)
-        Dim finish As Point = m_cSketcher.ConvertModelPoint2Video(m_cP1)
+        Dim start As Point = m_cViewer.ConvertModelPoint2Video(m_cP0)
+        Dim finish As Point = m_cViewer.ConvertModelPoint2Video(m_cP1)
         g.DrawLine(pen, start.X, start.Y, finish.X, start.Y)
         g.DrawLine(pen, finish.X, start.Y, finish.X, finish.Y)
         g.DrawLine(pen, finish.X, finish.Y, start.X, finish.Y)
@@ -613,7 +608,7 @@ Public Class WinZoom
     End Sub
 
     Public Function ProcessMouseButtonDown(e As MouseEventArgs) As Boolean
-        m_cP0 = m_cSketcher.ConvertVideoPoint2Model(e.Location)
+        m_cP0 = m_cViewer.ConvertVideoPoint2Model(e.Location)
         m_cP1 = m_cP0
         m_bOnDrawing = True
         Return True
@@ -622,9 +617,9 @@ Public Class WinZoom
     Public Function ProcessMouseButtonUp(e As MouseEventArgs) As Boolean
 
         If m_bOnDrawing Then
-            m_cP1 = m_cSketcher.ConvertVideoPoint2Model(e.Location)
-            Dim point1 As Point = m_cSketcher.ConvertModelPoint2Video(m_cP0)
-            Dim point2 As Point = m_cSketcher.ConvertModelPoint2Video(m_cP1)
+            m_cP1 = m_cViewer.ConvertVideoPoint2Model(e.Location)
+            Dim point1 As Point = m_cViewer.ConvertModelPoint2Video(m_cP0)
+            Dim point2 As Point = m_cViewer.ConvertModelPoint2Video(m_cP1)
             m_dWidth = point2.X - point1.X
             m_dHeight = point2.Y - point1.Y
             ' Normalises the corners so the drag direction does not matter.
@@ -644,7 +639,7 @@ Public Class WinZoom
 
     Public Function ProcessMouseMove(e As MouseEventArgs) As Boolean
         If m_bOnDrawing Then
-            m_cP1 = m_cSketcher.ConvertVideoPoint2Model(e.Location)
+            m_cP1 = m_cViewer.ConvertVideoPoint2Model(e.Location)
         End If
 
         Return True

@@ -199,14 +199,14 @@ Public Class dlgCADViewer
                     If (System.IO.File.Exists(strIronCADFolder & "\IronCAD.exe")) Then
                         ' The path is wrapped in quotes so a file path containing spaces reaches
                         ' IronCAD as one argument.
-                        Dim p As Process = Process.Start(strIronCADFolder & "\IronCAD.exe", Chr(34) & Me.IproCtrlCADViewer.CADFile & Chr(34))
+                        Process.Start(strIronCADFolder & "\IronCAD.exe", Chr(34) & Me.IproCtrlCADViewer.CADFile & Chr(34))
                     Else
                         ' Starting a document path opens it with the program associated with its
                         ' extension.
-                        Dim p As Process = Process.Start(Me.IproCtrlCADViewer.CADFile)
+                        Process.Start(Me.IproCtrlCADViewer.CADFile)
                     End If
                 Else
-                    Dim p As Process = Process.Start(Me.IproCtrlCADViewer.CADFile)
+                    Process.Start(Me.IproCtrlCADViewer.CADFile)
                 End If
             End If
 

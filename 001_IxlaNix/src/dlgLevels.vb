@@ -43,7 +43,7 @@ Public Class dlgLevels
         Next
 
         'load last color
-        ToggleColorElms.Checked = CBool(GetSetting("IxlaNix", "Settings", "ConvertElementsColor", CInt(0)))
+        ToggleColorElms.Checked = CBool(GetSetting("IxlaNix", "Settings", "ConvertElementsColor", 0))
 
         ' Stored as "A;R;G;B;Name", for example "255;255;0;0;Red". Val turns a non-numeric field
         ' into 0, and the name field is optional.
@@ -69,7 +69,7 @@ Public Class dlgLevels
     ''' The picker is placed over one cell. Resizing or scrolling moves that cell, so the picker is
     ''' hidden rather than left over a different row.
     ''' </summary>
-    Private Sub dlgCADLevels_ResizeBegin(sender As Object, e As EventArgs) Handles MyBase.ResizeBegin
+    Private Sub dlgLevels_ResizeBegin(sender As Object, e As EventArgs) Handles MyBase.ResizeBegin
         ColorPickerLevel.Visible = False
         GridLevels.ClearSelection()
     End Sub
@@ -190,15 +190,12 @@ Public Class dlgLevels
     End Sub
 
     Private Sub initGridLevels()
-        Dim GridColors As DataGridView = GridLevels
-
-        With GridColors
+        With GridLevels
             ' The other handlers rely on the column indices: 0 is the name, 1 the visibility
             ' checkbox, 2 the colour.
             .Columns.Clear()
             .Columns.Add("Name", My.Resources.SN_NAME)
-            Dim colors As DataGridViewCheckBoxColumn = New DataGridViewCheckBoxColumn()
-            .Columns.Add(colors)
+            .Columns.Add(New DataGridViewCheckBoxColumn())
 
             .Columns.Add("Color", My.Resources.SN_COLOR)
             .ColumnHeadersVisible = True
