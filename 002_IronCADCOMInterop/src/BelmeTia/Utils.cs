@@ -116,19 +116,18 @@ namespace BelmeTia
             string pathName = "";
             if (objShape == null)
                 return pathName;
-            str = Conversions.ToString(NewLateBinding.LateGet(objShape, (Type)null, "name", new object[0], (string[])null, (Type[])null, (bool[])null));
+            str = Conversions.ToString(NewLateBinding.LateGet(objShape, null, "name", new object[0], null, null, null));
             parent = RuntimeHelpers.GetObjectValue(objShape);
             // Climbs one parent per pass. A parent with SystemID 0 ends the walk and its name is
             // not added.
             do
             {
                 parent = RuntimeHelpers.GetObjectValue(sceneUtils.GetShapeParent(ref parent));
-                if (Operators.ConditionalCompareObjectNotEqual(NewLateBinding.LateGet(parent, (Type)null, "SystemID", new object[0], (string[])null, (Type[])null, (bool[])null), 0, false))
-                    str = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(NewLateBinding.LateGet(parent, (Type)null, "name", new object[0], (string[])null, (Type[])null, (bool[])null), "\r"), str));
+                if (Operators.ConditionalCompareObjectNotEqual(NewLateBinding.LateGet(parent, null, "SystemID", new object[0], null, null, null), 0, false))
+                    str = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject(NewLateBinding.LateGet(parent, null, "name", new object[0], null, null, null), "\r"), str));
             }
-            while (Operators.ConditionalCompareObjectNotEqual(NewLateBinding.LateGet(parent, (Type)null, "SystemID", new object[0], (string[])null, (Type[])null, (bool[])null), 0, false));
+            while (Operators.ConditionalCompareObjectNotEqual(NewLateBinding.LateGet(parent, null, "SystemID", new object[0], null, null, null), 0, false));
             pathName = str;
-            sceneUtils = null;
             return pathName;
         }
         /// <summary>
@@ -149,13 +148,13 @@ namespace BelmeTia
                 {
                     // The application object is exposed as ZIronCADApp or ZInovateApp depending on
                     // the host. The second name is tried only when the first throws.
-                    app = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(objTShape, (Type)null, "instanceshape", new object[0], (string[])null, (Type[])null, (bool[])null), (Type)null, "Application", new object[0], (string[])null, (Type[])null, (bool[])null), (Type)null, "ZIronCADApp", new object[0], (string[])null, (Type[])null, (bool[])null));
+                    app = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(objTShape, null, "instanceshape", new object[0], null, null, null), null, "Application", new object[0], null, null, null), null, "ZIronCADApp", new object[0], null, null, null));
                 }
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
                     if (app == null)
-                        app = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(objTShape, (Type)null, "instanceshape", new object[0], (string[])null, (Type[])null, (bool[])null), (Type)null, "Application", new object[0], (string[])null, (Type[])null, (bool[])null), (Type)null, "ZInovateApp", new object[0], (string[])null, (Type[])null, (bool[])null));
+                        app = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(objTShape, null, "instanceshape", new object[0], null, null, null), null, "Application", new object[0], null, null, null), null, "ZInovateApp", new object[0], null, null, null));
                     ProjectData.ClearProjectError();
                 }
                 if (app == null)
@@ -163,7 +162,7 @@ namespace BelmeTia
                 izBaseApp = (IZBaseApp)app;
                 IZDoc izDoc = izBaseApp.ActiveDoc;
                 izSceneDoc = (IZSceneDoc)izDoc;
-                elementId = Conversions.ToLong(NewLateBinding.LateGet(objTShape, (Type)null, "tsid", new object[0], (string[])null, (Type[])null, (bool[])null));
+                elementId = Conversions.ToLong(NewLateBinding.LateGet(objTShape, null, "tsid", new object[0], null, null, null));
                 izSceneDocUtility = (IZSceneDocUtility)izSceneDoc;
                 // A tsid outside the int range throws here and ends in the catch, giving null.
                 izElement = izSceneDocUtility.GetElementById(checked((int)elementId));
@@ -261,29 +260,29 @@ namespace BelmeTia
         /// </summary>
         public static void GetShapeRotation(object shape, ref double RotX, ref double RotY, ref double RotZ, ref double RotAngle)
         {
-            object position = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(shape, (Type)null, "Components", new object[1]
+            object position = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(shape, null, "Components", new object[1]
       {
                 EyeShapeComponentTypes.triPosition
-      }, (string[])null, (Type[])null, (bool[])null), (Type)null, "Item", new object[1]
+      }, null, null, null), null, "Item", new object[1]
       {
                 1
-      }, (string[])null, (Type[])null, (bool[])null));
-            RotX = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, (Type)null, "Variable", new object[1]
+      }, null, null, null));
+            RotX = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, null, "Variable", new object[1]
       {
                 EyePositionAndAnchorComponentVariables.triRotX
-      }, (string[])null, (Type[])null, (bool[])null), (Type)null, "Value", new object[0], (string[])null, (Type[])null, (bool[])null));
-            RotY = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, (Type)null, "Variable", new object[1]
+      }, null, null, null), null, "Value", new object[0], null, null, null));
+            RotY = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, null, "Variable", new object[1]
       {
                 EyePositionAndAnchorComponentVariables.triRotY
-      }, (string[])null, (Type[])null, (bool[])null), (Type)null, "Value", new object[0], (string[])null, (Type[])null, (bool[])null));
-            RotZ = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, (Type)null, "Variable", new object[1]
+      }, null, null, null), null, "Value", new object[0], null, null, null));
+            RotZ = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, null, "Variable", new object[1]
       {
                 EyePositionAndAnchorComponentVariables.triRotZ
-      }, (string[])null, (Type[])null, (bool[])null), (Type)null, "Value", new object[0], (string[])null, (Type[])null, (bool[])null));
-            RotAngle = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, (Type)null, "Variable", new object[1]
+      }, null, null, null), null, "Value", new object[0], null, null, null));
+            RotAngle = Conversions.ToDouble(NewLateBinding.LateGet(NewLateBinding.LateGet(position, null, "Variable", new object[1]
       {
                 EyePositionAndAnchorComponentVariables.triRotAngle
-      }, (string[])null, (Type[])null, (bool[])null), (Type)null, "Value", new object[0], (string[])null, (Type[])null, (bool[])null));
+      }, null, null, null), null, "Value", new object[0], null, null, null));
         }
         /// <summary>
         /// Centre of the circle through three points in the XY plane, from the slopes of chords
