@@ -177,7 +177,7 @@ line 0 30 0 0
 #End Region
 
     <Fact>
-    Public Sub B1_DialogOpensOwnedByTheFrameWithSettingsRestoredAndInsideTheFrame()
+    Public Sub DialogOpensOwnedByTheFrameWithSettingsRestoredAndInsideTheFrame()
         SaveSetting("IronPROXT-SelectFaces", "Dialog", "Top", "-3000")
         SaveSetting("IronPROXT-SelectFaces", "Dialog", "Left", "5000")
         Dim a = App(, "FileName1=2;FileName2=6;Separator=4;ExportPDF=1;ExportPDFPage=2")
@@ -194,7 +194,7 @@ line 0 30 0 0
     End Sub
 
     <Fact>
-    Public Sub B2_AutoSelectButtonsAndSelectionFilterRadios()
+    Public Sub AutoSelectButtonsAndSelectionFilterRadios()
         Dim a = App("select face Plate 2")
         Run(a, Sub(d)
                    Assert.Equal(0, Mgr(a).SelectionFilter)
@@ -213,7 +213,7 @@ line 0 30 0 0
     End Sub
 
     <Fact>
-    Public Sub B3_OkSavesSettingsAndExportsTheSelectedFace()
+    Public Sub OkSavesSettingsAndExportsTheSelectedFace()
         Dim a = App("select face Plate 2")
         Dim left = 0
         Dim msgs = Run(a, Sub(d)
@@ -243,7 +243,7 @@ line 0 30 0 0
     End Sub
 
     <Fact>
-    Public Sub B4_ClosingWithoutOkClearsSelectionAndRestoresTheFilter()
+    Public Sub ClosingWithoutOkClearsSelectionAndRestoresTheFilter()
         Dim a = App("select face Plate 2")
         Dim top = 0
         Dim msgs = Run(a, Sub(d)
@@ -258,7 +258,7 @@ line 0 30 0 0
     End Sub
 
     <Fact>
-    Public Sub B5_DialogRules()
+    Public Sub DialogRules()
         Run(App(), Sub(d)
                        d.TabControl1.SelectedTab = d.TabPage2
                        ' Opened with the defaults: PDF and bend labels off, so their options are disabled.
@@ -289,7 +289,7 @@ line 0 30 0 0
     End Sub
 
     <Fact>
-    Public Sub B6_UnitsFollowTheDocument()
+    Public Sub UnitsFollowTheDocument()
         File.WriteAllText(Path.Combine(Dir, "u.txt"), "units in" & vbLf & "mass lb" & vbLf & "angle rad")
         Dim doc = CType(New IronCAD.IronCADApp(Path.Combine(Dir, "u.txt"), Dir).ActiveDoc, IronCAD.SceneDoc)
         Dim u As New GARSAVIKUnits(doc)

@@ -2,12 +2,12 @@ Imports System.IO
 Imports Microsoft.Win32
 Imports Xunit
 
-''' <summary>The viewer's jobs through Program, dlgCADViewer and its dialogs, then the rules they rest on.
+''' <summary>The viewer's features through Program, dlgCADViewer and its dialogs, then the rules they rest on.
 ''' Plan's model extents are (0,0)-(200,100); see Ui.Plan.</summary>
 Public Class ViewerTests
     Private ReadOnly Left As MouseButtons = MouseButtons.Left
 
-    <Fact> Sub V1_StartWithAPathShowsItFitted_WithoutOneCancelEnds()
+    <Fact> Sub StartWithAPathShowsItFitted_WithoutOneCancelEnds()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim label As String = Nothing
@@ -33,7 +33,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V2_OpenAnotherDrawingShowsItFittedWithItsLayouts()
+    <Fact> Sub OpenAnotherDrawingShowsItFittedWithItsLayouts()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer
@@ -59,7 +59,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V3_ZoomButtonsWheelPanWindowAndDoubleClick()
+    <Fact> Sub ZoomButtonsWheelPanWindowAndDoubleClick()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer, s = c.ClientSize
@@ -105,7 +105,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V4_LayoutComboOffersPaperSpaceAndShowsIt()
+    <Fact> Sub LayoutComboOffersPaperSpaceAndShowsIt()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer
@@ -119,7 +119,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V5_ShowOriginDrawsAxesAtModelZero()
+    <Fact> Sub ShowOriginDrawsAxesAtModelZero()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer, bg = c.BackColor
@@ -134,7 +134,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V6_LevelsToggleAndRecolourLayers_AndConvertAllElements()
+    <Fact> Sub LevelsToggleAndRecolourLayers_AndConvertAllElements()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer, bg = c.BackColor
@@ -168,7 +168,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V7_SettingsOkSavesAndIsApplied_CancelChangesNothing()
+    <Fact> Sub SettingsOkSavesAndIsApplied_CancelChangesNothing()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), c = v.IproCtrlCADViewer
@@ -197,7 +197,7 @@ Public Class ViewerTests
                End Sub)
     End Sub
 
-    <Fact> Sub V8_InfoTellsTheProductIsNotLicensed()
+    <Fact> Sub InfoTellsTheProductIsNotLicensed()
         Ui.Run(Sub()
                    Dim v = Viewer(Plan)
                    Assert.Contains("not licensed", MessageOf(AddressOf v.tsBtnInfo.PerformClick))
@@ -206,7 +206,7 @@ Public Class ViewerTests
 
     ''' <summary>IronCAD.exe is a shell script here; MONO_IOMAP=all lets the code's "folder\IronCAD.exe" find it.
     ''' Without IronCAD the .dxf itself is started, which nothing opens on this machine: an error box.</summary>
-    <Fact> Sub V9_RunsIronCadFromTheRegistryFolder_ElseTheFile_ErrorsInABox()
+    <Fact> Sub RunsIronCadFromTheRegistryFolder_ElseTheFile_ErrorsInABox()
         Const key = "Software\IronCAD"
         Dim dir = Path.Combine(Path.GetTempPath(), "ixlanix tests", "ironcad"), marker = Path.Combine(dir, "args")
         Directory.CreateDirectory(dir)
@@ -234,7 +234,7 @@ Public Class ViewerTests
         End Try
     End Sub
 
-    <Fact> Sub V10_WindowBoundsSavedOnCloseRestoredOnStart()
+    <Fact> Sub WindowBoundsSavedOnCloseRestoredOnStart()
         Ui.Run(Sub()
                    ResetSettings()
                    Dim v = Viewer(Plan), r As New Rectangle(30, 40, 640, 480)
