@@ -1,5 +1,5 @@
 ' Stand-in for the IronCAD host application as BelmeTia sees it through the interop interfaces in
-' 002_IronCADCOMInterop/src/interop/ICApiIronCAD: the application (IZBaseApp, IZBaseAppOptions),
+' IronCADCOMInterop/src/interop/ICApiIronCAD: the application (IZBaseApp, IZBaseAppOptions),
 ' its frame window (IZFrame), the scene document (IZSceneDoc, IZDoc, IZSceneDocProperty) and its
 ' selection (IZSelectionMgr). The scene is read from a plain text file; parts are 2D profiles
 ' extruded along +Z (see Part.vb).
